@@ -285,7 +285,8 @@ Public Class mFrmH7816RS
             .ShowDialog()
 
             ' The dialog is modal, so this runs only after it closes. Closing this hidden form
-            ' then ends the program.
+            ' then ends the program. Mono ignores Close on a disabled form, so it is enabled first.
+            Me.Enabled = True
             Me.Close()
 
         End With 'プリント範囲予約 表示
