@@ -13,7 +13,7 @@ Public Class Frmステータス選択
     Public mudtStatus_SET() As udtStatus
 
     Dim mstrStatus_NM() As String
-    Public clbStatus As New CheckedListBox
+    Dim clbStatus As New CheckedListBox
     Dim btnOK As New Button
     Dim btnCancel As New Button
 

@@ -39,7 +39,7 @@ Public Class Frmプリント範囲
     Public txt旅行To As New NnsTextBox.NnsTextBox
     Public txt手配From As New NnsTextBox.NnsTextBox
     Public txt手配To As New NnsTextBox.NnsTextBox
-    Public btnステータス As New Button
+    Dim btnステータス As New Button
 
     Public rbn1_1 As New RadioButton, rbn1_2 As New RadioButton, rbn1_3 As New RadioButton, rbn1_4 As New RadioButton, rbn1_5 As New RadioButton, rbn1_6 As New RadioButton, rbn1_7 As New RadioButton, rbn1_8 As New RadioButton
     Public rbn2_1 As New RadioButton, rbn2_2 As New RadioButton, rbn2_3 As New RadioButton, rbn2_4 As New RadioButton, rbn2_5 As New RadioButton, rbn2_6 As New RadioButton, rbn2_7 As New RadioButton, rbn2_8 As New RadioButton
@@ -300,20 +300,16 @@ Public Class Frmプリント範囲
     '　機能：名称取得(旅行会社：名称・支店・電話)
     '**********************************************************************************
     Public Function FncRyokou_NST_Get(ByVal lngCD As Long, ByRef strNM As String, ByRef strSITEN As String, ByRef strTEL As String) As Boolean
-        Dim objRow() As Object = FncMaster_Row_Get("NM, SITEN_NM, TEL", "RYOKOU", lngCD)
-        If objRow Is Nothing Then
-            Return False
-        End If
-        strNM = objRow(0)
-        strSITEN = objRow(1)
-        strTEL = objRow(2)
-        Return True
+        Return FncNST_Get("RYOKOU", lngCD, strNM, strSITEN, strTEL)
     End Function
     '**********************************************************************************
     '　機能：名称取得(手配会社：名称・支店・電話)
     '**********************************************************************************
     Public Function FncTehai_NST_Get(ByVal lngCD As Long, ByRef strNM As String, ByRef strSITEN As String, ByRef strTEL As String) As Boolean
-        Dim objRow() As Object = FncMaster_Row_Get("NM, SITEN_NM, TEL", "TEHAI", lngCD)
+        Return FncNST_Get("TEHAI", lngCD, strNM, strSITEN, strTEL)
+    End Function
+    Private Function FncNST_Get(ByVal strTable As String, ByVal lngCD As Long, ByRef strNM As String, ByRef strSITEN As String, ByRef strTEL As String) As Boolean
+        Dim objRow() As Object = FncMaster_Row_Get("NM, SITEN_NM, TEL", strTable, lngCD)
         If objRow Is Nothing Then
             Return False
         End If
