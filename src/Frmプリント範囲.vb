@@ -309,7 +309,7 @@ Public Class Frmプリント範囲
         Return FncNST_Get("TEHAI", lngCD, strNM, strSITEN, strTEL)
     End Function
     Private Function FncNST_Get(ByVal strTable As String, ByVal lngCD As Long, ByRef strNM As String, ByRef strSITEN As String, ByRef strTEL As String) As Boolean
-        Dim objRow() As Object = FncMaster_Row_Get("NM, SITEN_NM, TEL", strTable, lngCD)
+        Dim objRow() As Object = gFncMaster_Row_Get(mcnnMate, "NM, SITEN_NM, TEL", strTable, lngCD)
         If objRow Is Nothing Then
             Return False
         End If
@@ -322,7 +322,7 @@ Public Class Frmプリント範囲
     '　機能：名称取得(添乗員：名称・電話)
     '**********************************************************************************
     Public Function FncTenjyo_NT_Get(ByVal lngCD As Long, ByRef strNM As String, ByRef strTEL As String) As Boolean
-        Dim objRow() As Object = FncMaster_Row_Get("NM, TEL", "TENJYO", lngCD)
+        Dim objRow() As Object = gFncMaster_Row_Get(mcnnMate, "NM, TEL", "TENJYO", lngCD)
         If objRow Is Nothing Then
             Return False
         End If
@@ -341,9 +341,5 @@ Public Class Frmプリント範囲
     '**********************************************************************************
     Public Function fncTanto_Nm_Get(ByVal lngCD As Long) As String
         Return gFncMaster_NM_Get(mcnnMate, "TANTO", lngCD)
-    End Function
-    Private Function FncMaster_Row_Get(ByVal strCols As String, ByVal strTable As String, ByVal lngCD As Long) As Object()
-        Return gobjCommDB.pfcSQL_Row_Get(mcnnMate, _
-            "SELECT " & strCols & " FROM " & strTable & " WHERE KAISYA = :KAISYA AND CD = :CD", "KAISYA", gintIni会社, "CD", lngCD)
     End Function
 End Class

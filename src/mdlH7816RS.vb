@@ -331,11 +331,17 @@ Public Module mdlH7816RS
     '　機能：マスタ(KAISYA,CD)の NM。無ければ ""
     '**********************************************************************************
     Public Function gFncMaster_NM_Get(ByVal cnnMate As Oracle.DataAccess.Client.OracleConnection, ByVal strTable As String, ByVal lngCD As Long) As String
-        Dim objRow() As Object = gobjCommDB.pfcSQL_Row_Get(cnnMate, _
-            "SELECT NM FROM " & strTable & " WHERE KAISYA = :KAISYA AND CD = :CD", "KAISYA", gintIni会社, "CD", lngCD)
+        Dim objRow() As Object = gFncMaster_Row_Get(cnnMate, "NM", strTable, lngCD)
         If objRow Is Nothing Then
             Return ""
         End If
         Return objRow(0)
+    End Function
+    '**********************************************************************************
+    '　機能：マスタ(KAISYA,CD)の一行の列 strCols。無ければ Nothing
+    '**********************************************************************************
+    Public Function gFncMaster_Row_Get(ByVal cnnMate As Oracle.DataAccess.Client.OracleConnection, ByVal strCols As String, ByVal strTable As String, ByVal lngCD As Long) As Object()
+        Return gobjCommDB.pfcSQL_Row_Get(cnnMate, _
+            "SELECT " & strCols & " FROM " & strTable & " WHERE KAISYA = :KAISYA AND CD = :CD", "KAISYA", gintIni会社, "CD", lngCD)
     End Function
 End Module
