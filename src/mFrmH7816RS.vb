@@ -1045,9 +1045,8 @@ Public Class mFrmH7816RS
         Findrow.Item("SITEN_NM") = gstrSITEN_NM
 
         Findrow.Item("KYAKU") = CInt(dRow.Item("KYAKU"))
-        Findrow.Item("TEN_TEL") = CLng(dRow.Item("TEN_CD"))
-
         Call SubTENJYO_Get(dRow.Item("TEN_CD"))
+        Findrow.Item("TEN_TEL") = gstrTEN_TEL
         Findrow.Item("TEN_NM") = gstrTEN_NM
 
         Call SubMENU_Get(dRow.Item("KYA1_SYO_CD"))
@@ -1664,8 +1663,8 @@ Public Class mFrmH7816RS
         gdtbMain.Columns.Add("KYAKU", GetType(System.Int32))
         gdtbMain.Columns.Item("KYAKU").DefaultValue = 0
 
-        gdtbMain.Columns.Add("TEN_TEL", GetType(System.Int64))
-        gdtbMain.Columns.Item("TEN_TEL").DefaultValue = 0
+        gdtbMain.Columns.Add("TEN_TEL", GetType(System.String))
+        gdtbMain.Columns.Item("TEN_TEL").DefaultValue = " "
 
         gdtbMain.Columns.Add("TEN_NM", GetType(System.String))
         gdtbMain.Columns.Item("TEN_NM").DefaultValue = " "

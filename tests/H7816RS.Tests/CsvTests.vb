@@ -14,7 +14,7 @@ Public Class CsvTests
         Assert.Equal("旅行手配別予約実績一覧(H7816RS)", strLine(0))
         Assert.StartsWith("店舗,利用日,曜日,時間,団体名１,旅行会社名,支店名,人数,添乗員携帯,添乗名,料理１名,ﾊﾞｽ名,ﾀｲﾌﾟ,ﾊﾟﾀｰﾝ,ｽﾃｰﾀｽ,予約区分,", strLine(1))
         Assert.Equal("本店," & Today.ToString("yyyy年MM月dd日") & "," & WeekdayName(Weekday(Today), True) &
-                     ",09:00,団体2,ＸＹＺツアー,大阪支店,20,7,添乗太郎,懐石料理,大型バス,団体,昼食,変更,通常,", strLine(2))
+                     ",09:00,団体2,ＸＹＺツアー,大阪支店,20,090-1234-5678,添乗太郎,懐石料理,大型バス,団体,昼食,変更,通常,", strLine(2))
         Assert.Contains(",12:30,団体1,", strLine(3))
         Assert.Contains("<XmlCSV_WRITE_PATHLast>" & strDir & "</XmlCSV_WRITE_PATHLast>", IO.File.ReadAllText(IniFile))
     End Sub
