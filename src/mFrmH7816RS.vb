@@ -1293,11 +1293,11 @@ Public Class mFrmH7816RS
         lngCRT_Date = CInt(Format(Now, "yyyyMMdd"))
 
         With gFrmプリント範囲
-            ' Item 11's flag is set to 1 around the name lookup, then copied back from this form's
-            ' item 11.
+            ' Item 11's flag is set to 1 around the name lookup, then put back to its first value.
+            Dim intFlag As Integer = .gudt項目Data(11).mintFlag
             .gudt項目Data(11).mintFlag = 1              '担当者　
             .CntHP.mcntHP_NAME(9) = .fncTanto_Nm_Get(glngIni担当者)          '担当者名
-            .gudt項目Data(11).mintFlag = gudt項目Data(11).mintFlag
+            .gudt項目Data(11).mintFlag = intFlag
 
             .CntHP.mcntHP_NAME(0) = gHeaderTitle
             .CntHP.mcntHP_Disp()
