@@ -1732,6 +1732,7 @@ Public Class mFrmH7816RS
                             ' for print, 3 for PDF.
                             gintPrintType = 1
                             FrmRptPrint.ShowDialog()
+                            FrmRptPrint.Dispose()
                             FrmRptPrint = Nothing
                         End If
                     End If
@@ -1749,6 +1750,7 @@ Public Class mFrmH7816RS
                             gFrmプリント範囲.CntFP.Refresh()
 
                             FrmRptPrint.ShowDialog()
+                            FrmRptPrint.Dispose()
                             FrmRptPrint = Nothing
                             'プリント終了メッセージの出力
                             With gobjCommDB
@@ -1780,6 +1782,7 @@ Public Class mFrmH7816RS
                                 gintPrintType = 3
 
                                 FrmRptPrint.ShowDialog()
+                                FrmRptPrint.Dispose()
                                 FrmRptPrint = Nothing
 
                                 'プリント終了メッセージの出力
