@@ -158,8 +158,8 @@ Public Class mFrmH7816RS
             .mstr画面定義_File = mstr画面定義_File
             ReDim .gudtCommandData(gudtCommandData.Length)
             ' Assigning an array shares it rather than copying it, so the dialog and this form
-            ' read and write the same entries. The defaults set through the dialog at 313 to 316
-            ' are therefore seen here too.
+            ' read and write the same entries. The defaults set through the dialog under 初期値セット
+            ' below are therefore seen here too.
             .gudtCommandData = gudtCommandData
             ReDim .gudtチェックボックス項目Data(gudtチェックボックス項目Data.Length)
             .gudtチェックボックス項目Data = gudtチェックボックス項目Data
@@ -972,14 +972,14 @@ Public Class mFrmH7816RS
         i_Mem = -1
 
         ' ReDim to -1 leaves an empty array, so a run with nothing selected adds no codes after
-        ' the leading 0 at 942.
+        ' the leading 0 in FncYOYAKU_Data_Get.
         ReDim mudtSTATUS_SET(-1)
         mintSTATUS_Free_MAX = 0
         For intI = 0 To intCount - 1
             If gFrmプリント範囲.gFrmステータス選択.mudtStatus_SET(intI).blnSEL = True Then
                 i_Mem += 1
                 ' mintSTATUS_Free_MAX always equals the number of selected codes, which is the
-                ' loop bound used at 943.
+                ' loop bound used in FncYOYAKU_Data_Get.
                 mintSTATUS_Free_MAX = i_Mem + 1
                 ReDim Preserve mudtSTATUS_SET(i_Mem)
                 mudtSTATUS_SET(i_Mem) = gFrmプリント範囲.gFrmステータス選択.mudtStatus_SET(intI).intCd
@@ -1496,9 +1496,9 @@ Public Class mFrmH7816RS
     Private Function fncCSV_Write_Title() As Boolean
 
         Dim strWork As String = ""
-        ' Index 3 is header set C (the CSV one loaded at 481). Its first 16 names match the 16
-        ' columns written per row in fncCSV_Write_Item, and names 17 to 39 produce empty trailing
-        ' columns.
+        ' Index 3 is header set C (the CSV one loaded in subXml_to_項目Data). Its first 16 names
+        ' match the 16 columns written per row in fncCSV_Write_Item, and names 17 to 39 produce
+        ' empty trailing columns.
         Dim intCol As Integer = 3
 
         With gudt帳票ヘッダー項目Data(intCol)
