@@ -922,7 +922,7 @@ Public Class mFrmH7816RS
 
             strSQL = strSQL & " FROM YOYAMAIN A,YOYASUB B " & vbCrLf
             strSQL = strSQL & " WHERE A.KAISYA  = " & gintIni会社 & vbCrLf
-            strSQL = strSQL & "   AND A.TENPO = " & CInt(CType(.txt店舗From, TextBox).Text) & vbCrLf
+            strSQL = strSQL & "   AND A.TENPO = " & CInt(.txt店舗From.Text) & vbCrLf
             strSQL = strSQL & "   AND A.DELDATE = 0 " & vbCrLf
             strSQL = strSQL & "   AND B.DELDATE = 0 " & vbCrLf
             strSQL = strSQL & "   AND A.KAISYA  =  B.KAISYA " & vbCrLf
@@ -935,11 +935,11 @@ Public Class mFrmH7816RS
             ' The date boxes hold yyyy/MM/dd text. Removing the slashes gives the eight-digit
             ' integer form that R_DATE is compared in. CInt raises if the text is empty or not
             ' numeric, and this function has no Try.
-            strSQL = strSQL & "   AND A.R_DATE BETWEEN " & CInt(Replace(CType(.txt日付From, TextBox).Text, "/", "")) & " AND "
-            strSQL = strSQL & CInt(Replace(CType(.txt日付To, TextBox).Text, "/", "")) & vbCrLf
+            strSQL = strSQL & "   AND A.R_DATE BETWEEN " & CInt(Replace(.txt日付From.Text, "/", "")) & " AND "
+            strSQL = strSQL & CInt(Replace(.txt日付To.Text, "/", "")) & vbCrLf
 
-            strSQL = strSQL & "   AND A.RYOKOU BETWEEN " & CLng(CType(.txt旅行From, TextBox).Text) & " AND "
-            strSQL = strSQL & CLng(CType(.txt旅行To, TextBox).Text) & vbCrLf
+            strSQL = strSQL & "   AND A.RYOKOU BETWEEN " & CLng(.txt旅行From.Text) & " AND "
+            strSQL = strSQL & CLng(.txt旅行To.Text) & vbCrLf
 
             ' Item 9's flag comes from field 2 of Xmlステータス ("0010", read as 10). Only then is the
             ' status list applied; with any other flag every status passes.
@@ -956,8 +956,8 @@ Public Class mFrmH7816RS
                 strSQL = strSQL & " ) " & vbCrLf
             End If
 
-            strSQL = strSQL & "   AND A.TEHAI BETWEEN " & CLng(CType(.txt手配From, TextBox).Text) & " AND "
-            strSQL = strSQL & CLng(CType(.txt手配To, TextBox).Text) & vbCrLf
+            strSQL = strSQL & "   AND A.TEHAI BETWEEN " & CLng(.txt手配From.Text) & " AND "
+            strSQL = strSQL & CLng(.txt手配To.Text) & vbCrLf
 
         End With
 
@@ -1142,7 +1142,7 @@ Public Class mFrmH7816RS
                             MsgBox(.mstrMsg_1)
                         End If
                     End With
-                    CType(.txt店舗From, TextBox).Focus()
+                    .txt店舗From.Focus()
                     .CntFP.mcntFPintPbar(1) = 0
                     .CntFP.cntsubFP_Disp(6)
                 End If
@@ -1177,101 +1177,101 @@ Public Class mFrmH7816RS
         gblnChk2_Flag8 = False
         With gFrmプリント範囲
             If .gudtラジオボックス項目Data(1).mintFlag = 1 Then
-                If CType(.rbn1_1, RadioButton).Checked = True Then
+                If .rbn1_1.Checked = True Then
                     gintRbn1_Type = 1
-                ElseIf CType(.rbn1_2, RadioButton).Checked = True Then
+                ElseIf .rbn1_2.Checked = True Then
                     gintRbn1_Type = 2
-                ElseIf CType(.rbn1_3, RadioButton).Checked = True Then
+                ElseIf .rbn1_3.Checked = True Then
                     gintRbn1_Type = 3
-                ElseIf CType(.rbn1_4, RadioButton).Checked = True Then
+                ElseIf .rbn1_4.Checked = True Then
                     gintRbn1_Type = 4
-                ElseIf CType(.rbn1_5, RadioButton).Checked = True Then
+                ElseIf .rbn1_5.Checked = True Then
                     gintRbn1_Type = 5
-                ElseIf CType(.rbn1_6, RadioButton).Checked = True Then
+                ElseIf .rbn1_6.Checked = True Then
                     gintRbn1_Type = 6
-                ElseIf CType(.rbn1_7, RadioButton).Checked = True Then
+                ElseIf .rbn1_7.Checked = True Then
                     gintRbn1_Type = 7
-                ElseIf CType(.rbn1_8, RadioButton).Checked = True Then
+                ElseIf .rbn1_8.Checked = True Then
                     gintRbn1_Type = 8
                 End If
             End If
 
             If .gudtラジオボックス項目Data(2).mintFlag = 1 Then
-                If CType(.rbn2_1, RadioButton).Checked = True Then
+                If .rbn2_1.Checked = True Then
                     gintRbn2_Type = 1
-                ElseIf CType(.rbn2_2, RadioButton).Checked = True Then
+                ElseIf .rbn2_2.Checked = True Then
                     gintRbn2_Type = 2
-                ElseIf CType(.rbn2_3, RadioButton).Checked = True Then
+                ElseIf .rbn2_3.Checked = True Then
                     gintRbn2_Type = 3
-                ElseIf CType(.rbn2_4, RadioButton).Checked = True Then
+                ElseIf .rbn2_4.Checked = True Then
                     gintRbn2_Type = 4
-                ElseIf CType(.rbn2_5, RadioButton).Checked = True Then
+                ElseIf .rbn2_5.Checked = True Then
                     gintRbn2_Type = 5
-                ElseIf CType(.rbn2_6, RadioButton).Checked = True Then
+                ElseIf .rbn2_6.Checked = True Then
                     gintRbn2_Type = 6
-                ElseIf CType(.rbn2_7, RadioButton).Checked = True Then
+                ElseIf .rbn2_7.Checked = True Then
                     gintRbn2_Type = 7
-                ElseIf CType(.rbn2_8, RadioButton).Checked = True Then
+                ElseIf .rbn2_8.Checked = True Then
                     gintRbn2_Type = 8
                 End If
             End If
             If .gudtラジオボックス項目Data(3).mintFlag = 1 Then
-                If CType(.rbn3_1, RadioButton).Checked = True Then
+                If .rbn3_1.Checked = True Then
                     gintRbn3_Type = 1
-                ElseIf CType(.rbn3_2, RadioButton).Checked = True Then
+                ElseIf .rbn3_2.Checked = True Then
                     gintRbn3_Type = 2
-                ElseIf CType(.rbn3_3, RadioButton).Checked = True Then
+                ElseIf .rbn3_3.Checked = True Then
                     gintRbn3_Type = 3
-                ElseIf CType(.rbn3_4, RadioButton).Checked = True Then
+                ElseIf .rbn3_4.Checked = True Then
                     gintRbn3_Type = 4
-                ElseIf CType(.rbn3_5, RadioButton).Checked = True Then
+                ElseIf .rbn3_5.Checked = True Then
                     gintRbn3_Type = 5
-                ElseIf CType(.rbn3_6, RadioButton).Checked = True Then
+                ElseIf .rbn3_6.Checked = True Then
                     gintRbn3_Type = 6
-                ElseIf CType(.rbn3_7, RadioButton).Checked = True Then
+                ElseIf .rbn3_7.Checked = True Then
                     gintRbn3_Type = 7
-                ElseIf CType(.rbn3_8, RadioButton).Checked = True Then
+                ElseIf .rbn3_8.Checked = True Then
                     gintRbn3_Type = 8
                 End If
             End If
 
 
             If .gudtチェックボックス項目Data(1).mintFlag = 1 Then
-                If CType(.chk1_1, CheckBox).Checked = True Then
+                If .chk1_1.Checked = True Then
                     gblnChk1_Flag1 = True
-                ElseIf CType(.chk1_2, CheckBox).Checked = True Then
+                ElseIf .chk1_2.Checked = True Then
                     gblnChk1_Flag2 = True
-                ElseIf CType(.chk1_3, CheckBox).Checked = True Then
+                ElseIf .chk1_3.Checked = True Then
                     gblnChk1_Flag3 = True
-                ElseIf CType(.chk1_4, CheckBox).Checked = True Then
+                ElseIf .chk1_4.Checked = True Then
                     gblnChk1_Flag4 = True
-                ElseIf CType(.chk1_5, CheckBox).Checked = True Then
+                ElseIf .chk1_5.Checked = True Then
                     gblnChk1_Flag5 = True
-                ElseIf CType(.chk1_6, CheckBox).Checked = True Then
+                ElseIf .chk1_6.Checked = True Then
                     gblnChk1_Flag6 = True
-                ElseIf CType(.chk1_7, CheckBox).Checked = True Then
+                ElseIf .chk1_7.Checked = True Then
                     gblnChk1_Flag7 = True
-                ElseIf CType(.chk1_8, CheckBox).Checked = True Then
+                ElseIf .chk1_8.Checked = True Then
                     gblnChk1_Flag8 = True
                 End If
             End If
 
             If .gudtチェックボックス項目Data(2).mintFlag = 1 Then
-                If CType(.chk2_1, CheckBox).Checked = True Then
+                If .chk2_1.Checked = True Then
                     gblnChk2_Flag1 = True
-                ElseIf CType(.chk2_2, CheckBox).Checked = True Then
+                ElseIf .chk2_2.Checked = True Then
                     gblnChk2_Flag2 = True
-                ElseIf CType(.chk2_3, CheckBox).Checked = True Then
+                ElseIf .chk2_3.Checked = True Then
                     gblnChk2_Flag3 = True
-                ElseIf CType(.chk2_4, CheckBox).Checked = True Then
+                ElseIf .chk2_4.Checked = True Then
                     gblnChk2_Flag4 = True
-                ElseIf CType(.chk2_5, CheckBox).Checked = True Then
+                ElseIf .chk2_5.Checked = True Then
                     gblnChk2_Flag5 = True
-                ElseIf CType(.chk2_6, CheckBox).Checked = True Then
+                ElseIf .chk2_6.Checked = True Then
                     gblnChk2_Flag6 = True
-                ElseIf CType(.chk2_7, CheckBox).Checked = True Then
+                ElseIf .chk2_7.Checked = True Then
                     gblnChk2_Flag7 = True
-                ElseIf CType(.chk2_8, CheckBox).Checked = True Then
+                ElseIf .chk2_8.Checked = True Then
                     gblnChk2_Flag8 = True
                 End If
             End If
@@ -1306,7 +1306,7 @@ Public Class mFrmH7816RS
             .txt日付From.Text = Format(lngCRT_Date, "0000/00/00")
             .txt日付To.Text = Format(lngCRT_Date, "0000/00/00")
 
-            Call CType(.txt店舗From, TextBox).Focus()
+            Call .txt店舗From.Focus()
         End With 'プリント範囲予約
     End Sub
     Public Sub gFrmプリント範囲_Disp_New_Go()
