@@ -182,7 +182,6 @@ Public Class mFrmH7816RS
             .CntHP.mcntHP_NAME(6) = Format(gintIni端末, "####0")
             .CntHP.mcntHP_NAME(7) = "担当者:"
             .CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "####0")
-            .CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "####0")
             'Printer指定 Ｓta
             If Len(mXml画面定義.Xmlプリンター.Trim) > 0 Then
                 .CntHP.mcntHP_NAME(11) = mXml画面定義.Xmlプリンター
@@ -619,32 +618,29 @@ Public Class mFrmH7816RS
     End Sub
     Private Sub subＣｏｍｍａｎｄ項目定義変換処理(ByVal strData() As String)
         Dim intI As Integer
-        Dim i_Cnt As Integer = 0
 
-        With Me
-            ' Case n copies strData(n) into entry n+1, so the command entries are one-based.
-            For intI = i_Cnt To strData.GetUpperBound(0)
+        ' Case n copies strData(n) into entry n+1, so the command entries are one-based.
+        For intI = 0 To strData.GetUpperBound(0)
 
-                Select Case intI
+            Select Case intI
 
-                    Case 0
+                Case 0
 
-                        gudtCommandData(1).mstrConnand = strData(0)
-                    Case 1
+                    gudtCommandData(1).mstrConnand = strData(0)
+                Case 1
 
-                        gudtCommandData(2).mstrConnand = strData(1)
-                    Case 2
+                    gudtCommandData(2).mstrConnand = strData(1)
+                Case 2
 
-                        gudtCommandData(3).mstrConnand = strData(2)
-                    Case 3
-                        gudtCommandData(4).mstrConnand = strData(3)
+                    gudtCommandData(3).mstrConnand = strData(2)
+                Case 3
+                    gudtCommandData(4).mstrConnand = strData(3)
 
-                    Case 4
-                        gudtCommandData(5).mstrConnand = strData(4)
+                Case 4
+                    gudtCommandData(5).mstrConnand = strData(4)
 
-                End Select
-            Next
-        End With
+            End Select
+        Next
     End Sub
 
 #End Region
@@ -1422,7 +1418,6 @@ Public Class mFrmH7816RS
         '２　作成ファイル(フルパス）ファイル名選択
         '４　ＣＳＶ書き込み処理(ファイル名選択 head＆項目・・・・ 
         gobjCommDB.pfcCSV_Write_Main()
-        Dim strFileName As String = gobjCommDB.mstrCSV_Write_File_Name
         Select Case gobjCommDB.mintCSV_Write_Status
             Case 0  '「ＮＯ」以外が選択された。ファイル名を抽出した。
                 With gobjCommDB
@@ -1559,7 +1554,6 @@ Public Class mFrmH7816RS
         fncCSV_Write_Item = True
         Dim dtrTarget As DataRow
         Dim strWork As String
-        Dim astrLine(1) As Object
         Dim i_Cnt As Integer = 0
         Dim i_mem As Integer = gdtbMain.Rows.Count - 1
 
@@ -1796,9 +1790,7 @@ Public Class mFrmH7816RS
                             End If
                         Else
                             'データ★なし
-                            With gobjCommDB
-                                gFrmプリント範囲.CntFP.mcntFPstrMsg = ""
-                            End With
+                            gFrmプリント範囲.CntFP.mcntFPstrMsg = ""
                             .CntFP.cntsubFP_Disp(5)
                         End If
                     End If
@@ -1815,7 +1807,6 @@ Public Class mFrmH7816RS
                     End If
             End Select
         End With
-        e = 0
     End Sub
     ''' <summary>
     ''' Output is refused while the dialog reports an input error; message 17 is shown in its place.
@@ -1848,7 +1839,6 @@ Public Class mFrmH7816RS
 
         '２　作成ファイル(フルパス）ファイル名選択
         gobjCommDB.pfcCSV_Write_Main()
-        Dim strFileName As String = gobjCommDB.mstrCSV_Write_File_Name
         Select Case gobjCommDB.mintCSV_Write_Status
             Case 0  '「ＮＯ」以外が選択された。ファイル名を抽出した。
                 With gobjCommDB
