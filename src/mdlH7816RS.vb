@@ -136,7 +136,7 @@ Public Module mdlH7816RS
 
     '起動引数
     Public Structure udtCommandData
-        Public mstrConnand As String
+        Public mstrCommand As String
     End Structure
 
     'チェックボックス・ラジオボックスのグループ定義
