@@ -947,7 +947,7 @@ Public Class mFrmH7816RS
                 ' always included. For example, selecting codes 2 and 5 gives "IN ( 0,2,5 )".
                 strSQL = strSQL & " AND A.STATUS IN ( 0"
                 For intI = 0 To mintSTATUS_Free_MAX - 1
-                    strSQL = strSQL & "," & Format(mudtSTATUS_SET(intI), "####0")
+                    strSQL = strSQL & "," & Format(mintSTATUS_SET(intI), "####0")
                 Next
                 strSQL = strSQL & " ) " & vbCrLf
             End If
@@ -969,7 +969,7 @@ Public Class mFrmH7816RS
 
         ' ReDim to -1 leaves an empty array, so a run with nothing selected adds no codes after
         ' the leading 0 in FncYOYAKU_Data_Get.
-        ReDim mudtSTATUS_SET(-1)
+        ReDim mintSTATUS_SET(-1)
         mintSTATUS_Free_MAX = 0
         For intI = 0 To intCount - 1
             If gFrmプリント範囲.gFrmステータス選択.mudtStatus_SET(intI).blnSEL = True Then
@@ -977,8 +977,8 @@ Public Class mFrmH7816RS
                 ' mintSTATUS_Free_MAX always equals the number of selected codes, which is the
                 ' loop bound used in FncYOYAKU_Data_Get.
                 mintSTATUS_Free_MAX = i_Mem + 1
-                ReDim Preserve mudtSTATUS_SET(i_Mem)
-                mudtSTATUS_SET(i_Mem) = gFrmプリント範囲.gFrmステータス選択.mudtStatus_SET(intI).intCd
+                ReDim Preserve mintSTATUS_SET(i_Mem)
+                mintSTATUS_SET(i_Mem) = gFrmプリント範囲.gFrmステータス選択.mudtStatus_SET(intI).intCd
             End If
         Next intI
     End Sub
@@ -986,32 +986,32 @@ Public Class mFrmH7816RS
     ''' Returns True whenever it finishes; a failed conversion or lookup raises rather than
     ''' returning False.
     ''' </summary>
-    Private Function FncdtbTable_To_dtbMain(ByVal Datatable As DataTable) As Boolean
+    Private Function FncdtbTable_To_dtbMain(ByVal dtbTable As DataTable) As Boolean
         Dim intI As Integer
 
         FncdtbTable_To_dtbMain = True
 
-        For intI = 0 To Datatable.Rows.Count - 1
-            Call SubYOYAKU_Syori(Datatable.Rows(intI), intI)
+        For intI = 0 To dtbTable.Rows.Count - 1
+            Call SubYOYAKU_Syori(dtbTable.Rows(intI), intI)
         Next
     End Function
     Private Sub SubYOYAKU_Syori(ByVal dRow As DataRow, ByVal intSeq As Integer)
         Dim Findrow As DataRow
-        Dim strKey(4) As Object
+        Dim objKey(4) As Object
 
         ' dRow's index arrives zero-based and ByVal, so the increment makes SEQ start at 1 without
         ' touching the caller's loop counter.
         intSeq += 1
         ' The key order here must match the PrimaryKey column order built in subMainDataTable_Set:
         ' SEQ, TENPO, RYOKOU, R_DATE, RS_TIME.
-        strKey(0) = intSeq
-        strKey(1) = CInt(dRow.Item("TENPO"))
-        strKey(2) = CLng(dRow.Item("RYOKOU"))
-        strKey(3) = CInt(dRow.Item("R_DATE"))
-        strKey(4) = CInt(dRow.Item("RS_TIME"))
+        objKey(0) = intSeq
+        objKey(1) = CInt(dRow.Item("TENPO"))
+        objKey(2) = CLng(dRow.Item("RYOKOU"))
+        objKey(3) = CInt(dRow.Item("R_DATE"))
+        objKey(4) = CInt(dRow.Item("RS_TIME"))
         ' SEQ is the source row position plus one, so every key is unique within one load. Two
         ' bookings with the same store, agency, date and time therefore stay as separate rows.
-        Findrow = gdtbMain.Rows.Find(strKey)
+        Findrow = gdtbMain.Rows.Find(objKey)
 
         If Findrow Is Nothing Then  '該当が無ければ、追加
             Findrow = gdtbMain.NewRow()
@@ -1285,8 +1285,8 @@ Public Class mFrmH7816RS
     ''' FncYOYAKU_Data_Get strips these again before comparing.
     ''' </summary>
     Public Sub gFrmプリント範囲_ShownGo()
-        Dim lngCRT_Date As Integer
-        lngCRT_Date = CInt(Format(Now, "yyyyMMdd"))
+        Dim intCRT_Date As Integer
+        intCRT_Date = CInt(Format(Now, "yyyyMMdd"))
 
         With gFrmプリント範囲
             ' Item 11's flag is set to 1 around the name lookup, then put back to its first value.
@@ -1299,8 +1299,8 @@ Public Class mFrmH7816RS
             .CntHP.mcntHP_Disp()
 
             'フォーカス
-            .txt日付From.Text = Format(lngCRT_Date, "0000/00/00")
-            .txt日付To.Text = Format(lngCRT_Date, "0000/00/00")
+            .txt日付From.Text = Format(intCRT_Date, "0000/00/00")
+            .txt日付To.Text = Format(intCRT_Date, "0000/00/00")
 
             Call .txt店舗From.Focus()
         End With 'プリント範囲予約
@@ -1620,27 +1620,27 @@ Public Class mFrmH7816RS
     ''' raise a duplicate-column error. Shown calls it once.
     ''' </summary>
     Private Sub subMainDataTable_Set()
-        Dim lngKey(4) As DataColumn
+        Dim colKey(4) As DataColumn
 
         gdtbMain.Clear()
-        lngKey(0) = gdtbMain.Columns.Add("SEQ", GetType(System.Int32))
+        colKey(0) = gdtbMain.Columns.Add("SEQ", GetType(System.Int32))
         gdtbMain.Columns.Item("SEQ").DefaultValue = 0
 
-        lngKey(1) = gdtbMain.Columns.Add("TENPO", GetType(System.Int32))
+        colKey(1) = gdtbMain.Columns.Add("TENPO", GetType(System.Int32))
         gdtbMain.Columns.Item("TENPO").DefaultValue = 0
 
-        lngKey(2) = gdtbMain.Columns.Add("RYOKOU", GetType(System.Int64))
+        colKey(2) = gdtbMain.Columns.Add("RYOKOU", GetType(System.Int64))
         gdtbMain.Columns.Item("RYOKOU").DefaultValue = 0
 
-        lngKey(3) = gdtbMain.Columns.Add("R_DATE", GetType(System.Int32))
+        colKey(3) = gdtbMain.Columns.Add("R_DATE", GetType(System.Int32))
         gdtbMain.Columns.Item("R_DATE").DefaultValue = 0
 
-        lngKey(4) = gdtbMain.Columns.Add("RS_TIME", GetType(System.Int32))
+        colKey(4) = gdtbMain.Columns.Add("RS_TIME", GetType(System.Int32))
         gdtbMain.Columns.Item("RS_TIME").DefaultValue = 0
 
         ' The five-column key lets SubYOYAKU_Syori look rows up with Rows.Find; the key array
         ' there must follow this order.
-        gdtbMain.PrimaryKey = lngKey
+        gdtbMain.PrimaryKey = colKey
 
         gdtbMain.Columns.Add("YOUBI", GetType(System.String))
         gdtbMain.Columns.Item("YOUBI").DefaultValue = " "
@@ -1683,16 +1683,16 @@ Public Class mFrmH7816RS
 
     End Sub
     Private Sub subSNAMEDataTable_Set()
-        Dim lngKey(1) As DataColumn
+        Dim colKey(1) As DataColumn
 
         gdtbSNAME.Clear()
-        lngKey(0) = gdtbSNAME.Columns.Add("MAIN", GetType(System.Int32))
+        colKey(0) = gdtbSNAME.Columns.Add("MAIN", GetType(System.Int32))
         gdtbSNAME.Columns.Item("MAIN").DefaultValue = 0
 
-        lngKey(1) = gdtbSNAME.Columns.Add("SUB", GetType(System.Int64))
+        colKey(1) = gdtbSNAME.Columns.Add("SUB", GetType(System.Int64))
         gdtbSNAME.Columns.Item("SUB").DefaultValue = 0
 
-        gdtbSNAME.PrimaryKey = lngKey
+        gdtbSNAME.PrimaryKey = colKey
 
         gdtbSNAME.Columns.Add("NM", GetType(System.String))
         gdtbSNAME.Columns.Item("NM").DefaultValue = ""

@@ -83,7 +83,7 @@ Public Module mdlH7816RS
 
     'ステータス選択(コード)
     Public mintSTATUS_Free_MAX As Integer
-    Public mudtSTATUS_SET() As Integer
+    Public mintSTATUS_SET() As Integer
 
     'ファンクションキーの色
     Public gcolB表示 As Color = Color.LightSkyBlue
